@@ -1,0 +1,12 @@
+-- MT1280 商品CSV取込 : メッセージ
+INSERT INTO MSGMF (MSGNO, MSG) VALUES (20, 'エラーが発生しました。');
+INSERT INTO MSGMF (MSGNO, MSG) VALUES (21, '処理を取消しました。');
+INSERT INTO MSGMF (MSGNO, MSG) VALUES (22, 'ファイルが見つからないか、同名のファイルを削除できません。');
+INSERT INTO MSGMF (MSGNO, MSG) VALUES (23, '同名のファイルを削除できません。');
+INSERT INTO MSGMF (MSGNO, MSG) VALUES (24, '印刷中です。');
+INSERT INTO MSGMF (MSGNO, MSG) VALUES (25, '印刷しました。');
+INSERT INTO MSGMF (MSGNO, MSG) VALUES (26, 'ＣＳＶ書出し中です。');
+INSERT INTO MSGMF (MSGNO, MSG) VALUES (27, 'ＣＳＶ書出しが終了しました。');
+INSERT INTO MSGMF (MSGNO, MSG) VALUES (28, 'ＰＤＦ書出し中です。');
+INSERT INTO MSGMF (MSGNO, MSG) VALUES (29, 'ＰＤＦ書出しが終了しました。');
+INSERT INTO MSGMF (MSGNO, MSG) VALUES (90, '画面定義ファイルが読めません。');
