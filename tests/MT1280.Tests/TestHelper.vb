@@ -63,7 +63,6 @@ Friend Module TestHelper
         If strItem IsNot Nothing Then SubDefinition(strItem)
         GetType(mdlMT1280).TypeInitializer.Invoke(Nothing, Nothing)
         gstrMessages.Clear()
-        mqueAnswer.Clear()
         If mtmrAnswer Is Nothing Then
             mtmrAnswer = New Timer With {.Interval = 100}
             AddHandler mtmrAnswer.Tick, AddressOf SubAnswer_Tick
@@ -118,7 +117,7 @@ Friend Module TestHelper
         SubKey(frmMain, 10)
     End Sub
 
-    ''' <summary>Answers the next dialogs in turn; message boxes are noted and closed on their own.</summary>
+    ''' <summary>Answers the next dialogs in turn (queued before the key or start that opens them); message boxes are noted and closed on their own.</summary>
     Friend Sub SubAnswer(ByVal ParamArray fncAnswer() As Func(Of Form, Boolean))
         For Each fncItem As Func(Of Form, Boolean) In fncAnswer
             mqueAnswer.Enqueue(fncItem)
@@ -180,6 +179,13 @@ Friend Module TestHelper
         frmMain.Close()
         frmMain.Dispose()
         SubPump(100)
+        mqueAnswer.Clear()
+    End Sub
+
+    'コントロールのクリック(Handles ～.Click の処理が動く)
+    Friend Sub SubClick(ByVal ctlItem As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctlItem, {EventArgs.Empty})
+        SubPump(200)
     End Sub
 
 End Module
