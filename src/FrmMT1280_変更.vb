@@ -63,7 +63,7 @@ Public Class FrmMT1280_変更
 
     '定義ファイルに書き、メイン画面の定義にする
     Private Sub subSave(ByVal sender As Object, ByVal e As EventArgs)
-        Dim objData As Object = mXml画面定義
+        Dim objData As ValueType = mXml画面定義
         For Each dgrRow As DataGridViewRow In mdgvItem.Rows
             With dgrRow
                 GetType(mFrmMT1280.XmlData).GetField("Xml" & CStr(.Cells(0).Value)).SetValue(objData,

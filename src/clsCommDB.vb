@@ -167,8 +167,8 @@ Namespace clsCommDB
             End Try
         End Function
 
-        '表の最初の行を構造体(またはクラス)の同名項目へ。項目名は型の接頭語(mint等4文字)を除いた列名。行が無ければFalse
-        Public Shared Function pfcTable_To_Data(ByVal dtbData As DataTable, ByRef objData As Object) As Boolean
+        '表の最初の行を構造体の同名項目へ。項目名は型の接頭語(mint等4文字)を除いた列名。行が無ければFalse
+        Public Shared Function pfcTable_To_Data(ByVal dtbData As DataTable, ByRef objData As ValueType) As Boolean
             If dtbData.Rows.Count = 0 Then Return False
             For Each objField As Reflection.FieldInfo In objData.GetType().GetFields()
                 Dim strColumn As String = objField.Name.Substring(4)

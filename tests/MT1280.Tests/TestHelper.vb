@@ -79,7 +79,7 @@ Friend Module TestHelper
     ''' (Field without its Xml prefix); the title opens the staff master (column 14).
     ''' </summary>
     Friend Sub SubDefinition(ByVal strItem() As String)
-        Dim objData As Object = New mFrmMT1280.XmlData
+        Dim objData As ValueType = New mFrmMT1280.XmlData
         For Each strEntry As String In {"タイトル=テスト取込,1,14,0,0,0,0", "帳票ヘッダーA=ライン,店舗,部門,商品,商品名称,エラー内容"}.Concat(strItem)
             Dim strPart() As String = strEntry.Split({"="c}, 2)
             GetType(mFrmMT1280.XmlData).GetField("Xml" & strPart(0)).SetValue(objData, "Dummy," & strPart(1) & ",,")
