@@ -23,7 +23,7 @@ Public Class FrmMT1280_変更
     Public Sub New()
         Me.Text = "項目定義"
         Me.ClientSize = New Size(800, 600)
-        Me.StartPosition = FormStartPosition.CenterParent
+        Me.StartPosition = FormStartPosition.CenterScreen
         For Each strTitle As String In {"項目", "名称", "Flag", "Col", "Check", "Num", "Zero", "Byte"}
             mdgvItem.Columns.Add(strTitle, strTitle)
         Next

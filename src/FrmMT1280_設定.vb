@@ -22,7 +22,7 @@ Public Class FrmMT1280_設定
         Me.Text = "設定"
         Me.ClientSize = New Size(560, 250)
         Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
+        Me.StartPosition = FormStartPosition.CenterScreen
         For Each objRow As Object() In {New Object() {"CSV読込フォルダー", mtxtCSV_READ, mchkCSV_READ_Last},
                                         New Object() {"CSV書出しフォルダー", mtxtCSV_WRITE, mchkCSV_WRITE_Last},
                                         New Object() {"PDFフォルダー", mtxtPDF, Nothing},

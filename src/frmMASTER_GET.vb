@@ -34,7 +34,7 @@ Namespace frmMASTER_GET
             Me.Text = "マスタ検索"
             Me.ClientSize = New Size(400, 416)
             Me.FormBorderStyle = FormBorderStyle.FixedDialog
-            Me.StartPosition = FormStartPosition.CenterParent
+            Me.StartPosition = FormStartPosition.CenterScreen
             mlvwList.Columns.Add("コード", 100)
             mlvwList.Columns.Add("名称", 260)
             Me.Controls.AddRange({mlvwList, mbtnOK, mbtnCancel})

@@ -18,7 +18,7 @@ Namespace frmPassWord
             Me.Text = "パスワード"
             Me.ClientSize = New Size(270, 100)
             Me.FormBorderStyle = FormBorderStyle.FixedDialog
-            Me.StartPosition = FormStartPosition.CenterParent
+            Me.StartPosition = FormStartPosition.CenterScreen
             Me.Controls.AddRange({New Label With {.Text = "パスワード", .Location = New Point(12, 20), .AutoSize = True},
                                   mtxtPassWord, mbtnOK, mbtnCancel})
             Me.AcceptButton = mbtnOK

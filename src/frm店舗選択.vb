@@ -33,7 +33,7 @@ Namespace frm店舗選択
         Public Sub New()
             Me.ClientSize = New Size(320, 394)
             Me.FormBorderStyle = FormBorderStyle.FixedDialog
-            Me.StartPosition = FormStartPosition.CenterParent
+            Me.StartPosition = FormStartPosition.CenterScreen
             Me.Controls.AddRange({mclbTenpo, mbtnOK, mbtnCancel})
             Me.AcceptButton = mbtnOK
             Me.CancelButton = mbtnCancel

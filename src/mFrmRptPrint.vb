@@ -30,7 +30,7 @@ Public Class mFrmRptPrint
     Public Sub New()
         Me.Text = gHeaderTitle & " エラーリスト"
         Me.ClientSize = New Size(900, 700)
-        Me.StartPosition = FormStartPosition.CenterParent
+        Me.StartPosition = FormStartPosition.CenterScreen
         Me.Controls.Add(mppcView)
         Me.Controls.Add(mbtnClose)
         AddHandler mbtnClose.Click, AddressOf subClose

@@ -41,11 +41,19 @@ Friend Module TestHelper
         Return dtbData
     End Function
 
+    '各行を空白区切りの文字列に(数値は小数部の0を除く)
+    Friend Function FncRows(ByVal strSQL As String) As String()
+        Return FncTable(strSQL).Rows.Cast(Of DataRow)().Select(Function(dtrRow) String.Join(" ", dtrRow.ItemArray.Select(
+            Function(objItem) If(TypeOf objItem Is Decimal, CDec(objItem).ToString("0.##"), Convert.ToString(objItem))))).ToArray()
+    End Function
+
     ''' <summary>
     ''' Starts the program as a new process would: test data reloaded, settings pointing at the test
-    ''' database, the definition file removed (or written from strItem), the shared module initialised anew.
+    ''' database (with strSQL run after the test data), the definition file removed (or written from
+    ''' strItem), the shared module initialised anew.
     ''' </summary>
-    Friend Function FncStart(Optional ByVal strItem() As String = Nothing, Optional ByVal strStaff As String = "00001") As mFrmMT1280
+    Friend Function FncStart(Optional ByVal strItem() As String = Nothing, Optional ByVal strStaff As String = "00001",
+                             Optional ByVal strSQL As String = "") As mFrmMT1280
         If Not mblnDB Then
             SubSQL("DROP DATABASE IF EXISTS mt1280_test", "postgres")
             SubSQL("CREATE DATABASE mt1280_test ENCODING 'UTF8' TEMPLATE template0", "postgres")
@@ -54,7 +62,7 @@ Friend Module TestHelper
             Next
             mblnDB = True
         End If
-        SubSQL(File.ReadAllText(Path.Combine(gstrRoot, "tests", "MT1280.Tests", "testdata.sql")))
+        SubSQL(File.ReadAllText(Path.Combine(gstrRoot, "tests", "MT1280.Tests", "testdata.sql")) & strSQL)
         Directory.CreateDirectory(gstrIni)
         Directory.CreateDirectory(gstrWork)
         File.WriteAllText(Path.Combine(gstrIni, "初期設定.xml"), File.ReadAllText(Path.Combine(gstrRoot, "src", "INI", "初期設定.xml")) _
