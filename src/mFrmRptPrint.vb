@@ -10,7 +10,7 @@ Imports PdfSharp.Pdf
 Public Class mFrmRptPrint
     Inherits System.Windows.Forms.Form
 
-    '帳票の文字列(位置は1/100インチ、大きさはポイント)
+    '帳票の文字列(位置と大きさはポイント、A4 595×842)
     Friend Structure udtText
         Public sngX As Single
         Public sngY As Single
@@ -67,7 +67,7 @@ Public Class mFrmRptPrint
         With gudt帳票ヘッダー項目Data(0)
             strTitle = {.mstrHeaderNm1, .mstrHeaderNm2, .mstrHeaderNm3, .mstrHeaderNm4, .mstrHeaderNm5, .mstrHeaderNm6}
         End With
-        sngWidth = {60, 60, 60, 140, 250, 0}
+        sngWidth = {43, 43, 43, 90, 150, 0}
         For lngI As Integer = 1 To gudtSYOHN.Length - 1
             With gudtSYOHN(lngI)
                 If .mintERR <> 0 Then
@@ -80,17 +80,17 @@ Public Class mFrmRptPrint
         intMax = Math.Max(1, (lstRow.Count + mintLine - 1) \ mintLine)
         For intPage = 1 To intMax
             Dim lstText As New List(Of udtText)
-            lstText.Add(New udtText With {.sngX = 40, .sngY = 40, .sngSize = 14,
+            lstText.Add(New udtText With {.sngX = 30, .sngY = 30, .sngSize = 14,
                         .strText = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & " エラーリスト(" & gstrPGMID & ")"})
-            lstText.Add(New udtText With {.sngX = 600, .sngY = 46, .sngSize = 9,
+            lstText.Add(New udtText With {.sngX = 430, .sngY = 34, .sngSize = 9,
                         .strText = Format(Now, "yyyy/MM/dd HH:mm") & "  " & intPage & " / " & intMax})
-            Dim sngX As Single = 40
+            Dim sngX As Single = 30
             For intCol As Integer = 0 To 5
                 '店舗(項目2)と部門(項目8)はCSVと同じく対象の時だけ
                 If (intCol = 1 And gudt項目Data(2).intFlag <> 1) Or (intCol = 2 And gudt項目Data(8).intFlag <> 1) Then Continue For
-                lstText.Add(New udtText With {.sngX = sngX, .sngY = 90, .sngSize = 9, .strText = strTitle(intCol)})
+                lstText.Add(New udtText With {.sngX = sngX, .sngY = 65, .sngSize = 9, .strText = strTitle(intCol)})
                 For intRow As Integer = (intPage - 1) * mintLine To Math.Min(intPage * mintLine, lstRow.Count) - 1
-                    lstText.Add(New udtText With {.sngX = sngX, .sngY = 112 + (intRow Mod mintLine) * 16, .sngSize = 9,
+                    lstText.Add(New udtText With {.sngX = sngX, .sngY = 81 + (intRow Mod mintLine) * 11.5!, .sngSize = 8,
                                                   .strText = lstRow(intRow)(intCol)})
                 Next
                 sngX = sngX + sngWidth(intCol)
@@ -101,6 +101,7 @@ Public Class mFrmRptPrint
     End Sub
 
     Private Sub subPrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
+        e.Graphics.PageUnit = GraphicsUnit.Point
         For Each udtData As udtText In mlstPage(mintPrintPage)
             Using fntText As New Font(mstrFont, udtData.sngSize)
                 e.Graphics.DrawString(udtData.strText, fntText, Brushes.Black, udtData.sngX, udtData.sngY)
@@ -119,9 +120,8 @@ Public Class mFrmRptPrint
                 pdfPage.Size = PdfSharp.PageSize.A4
                 Using xgrPage As XGraphics = XGraphics.FromPdfPage(pdfPage)
                     For Each udtData As udtText In lstText
-                        '1/100インチをポイントへ
                         xgrPage.DrawString(udtData.strText, New XFont(mstrFont, udtData.sngSize), XBrushes.Black,
-                                           udtData.sngX * 0.72, udtData.sngY * 0.72, XStringFormats.TopLeft)
+                                           udtData.sngX, udtData.sngY, XStringFormats.TopLeft)
                     Next
                 End Using
             Next

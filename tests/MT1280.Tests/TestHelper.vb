@@ -125,7 +125,10 @@ Friend Module TestHelper
         SubKey(frmMain, 10)
     End Sub
 
-    ''' <summary>Answers the next dialogs in turn (queued before the key or start that opens them); message boxes are noted and closed on their own.</summary>
+    ''' <summary>
+    ''' Answers the next dialogs in turn (queued before the key or start that opens them); an answer that returns
+    ''' False is tried again at the next tick. Message boxes are noted and closed on their own.
+    ''' </summary>
     Friend Sub SubAnswer(ByVal ParamArray fncAnswer() As Func(Of Form, Boolean))
         For Each fncItem As Func(Of Form, Boolean) In fncAnswer
             mqueAnswer.Enqueue(fncItem)
@@ -140,7 +143,7 @@ Friend Module TestHelper
             gstrMessages.Add(CStr(objText.GetValue(frmTop)))
             frmTop.Close()
         ElseIf mqueAnswer.Count > 0 Then
-            mqueAnswer.Dequeue()(frmTop)
+            If mqueAnswer.Peek()(frmTop) Then mqueAnswer.Dequeue()
         Else
             gstrMessages.Add("unexpected dialog: " & frmTop.Text)
             frmTop.Close()
