@@ -27,8 +27,10 @@ Public Class FrmMT1280_変更
         For Each strTitle As String In {"項目", "名称", "Flag", "Col", "Check", "Num", "Zero", "Byte"}
             mdgvItem.Columns.Add(strTitle, strTitle)
         Next
+        For Each dgcColumn As DataGridViewColumn In mdgvItem.Columns
+            dgcColumn.Width = If(dgcColumn.Index = 1, 220, If(dgcColumn.Index = 0, 100, 64))
+        Next
         mdgvItem.Columns(0).ReadOnly = True
-        mdgvItem.Columns(1).Width = 220
         mpnlButton.Controls.AddRange({mbtnSave, mbtnClose})
         Me.Controls.AddRange({mdgvItem, mtxtHeader, mpnlButton})
         Me.CancelButton = mbtnClose
