@@ -47,7 +47,7 @@ Namespace clsCommDB
             Public XmlSYS_TYPE As String
         End Class
 
-        Public Const mstrIni_File As String = "初期設定.xml"
+        Private Const mstrIni_File As String = "初期設定.xml"
 
         Public mstrPATH As String
         Public Xml初期設定 As XmlIniData
