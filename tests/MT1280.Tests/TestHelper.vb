@@ -78,7 +78,11 @@ Friend Module TestHelper
         End If
         Dim frmMain As New mFrmMT1280
         frmMain.Show()
-        SubPump()
+        'Shownが済むまで(ヘッダーのタイトルが入るまで、10秒まで)
+        For intWait As Integer = 1 To 100
+            SubPump(100)
+            If frmMain.CntHP.mcntHP_NAME(0) IsNot Nothing Then Exit For
+        Next
         Return frmMain
     End Function
 
@@ -103,7 +107,7 @@ Friend Module TestHelper
         Return strFile
     End Function
 
-    Friend Sub SubPump(Optional ByVal intMs As Integer = 400)
+    Friend Sub SubPump(ByVal intMs As Integer)
         Dim dtmEnd As Date = Now.AddMilliseconds(intMs)
         Do
             Application.DoEvents()
