@@ -11,7 +11,6 @@ Imports Npgsql
 Namespace System.Data.OracleClient
 
     Public Class OracleConnection
-        Implements IDisposable
 
         Public ConnectionString As String
         Friend mcnnPg As NpgsqlConnection
@@ -49,10 +48,6 @@ Namespace System.Data.OracleClient
         Public Function BeginTransaction() As OracleTransaction
             Return New OracleTransaction(Me, mcnnPg.BeginTransaction())
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
-        End Sub
     End Class
 
     Public Class OracleTransaction
