@@ -21,7 +21,8 @@ Partial Public Class mFrmMT1280
     ''' <summary>
     ''' Puts mXml画面定義 into effect: gudt項目Data(0) from the title (its column is the staff master
     ''' opened by Shift+F1), the kind and header lines, items 2 to 77, gintMax_colam, the report
-    ''' header, and gobjSyohn.mbln有効 so that an update writes only the columns the CSV carries.
+    ''' header, and gobjSyohn.mbln有効 so that an update writes only the columns the CSV carries
+    ''' (both halves of a price pair one of whose columns it carries).
     ''' </summary>
     Friend Sub subXml_to_項目Data()
         Dim strXml() As String
@@ -52,6 +53,11 @@ Partial Public Class mFrmMT1280
             If gudt項目Data(intI).intFlag = 1 And gudt項目Data(intI).intColam > gintMax_colam Then
                 gintMax_colam = gudt項目Data(intI).intColam
             End If
+        Next
+        '売価・原価の対は片方が対象なら両方を書く(残りはSubudtSyohn_To_gobjSyohnが計算する)
+        For Each intI In {33, 35, 37, 39, 42, 44, 47, 49}
+            gobjSyohn.mbln有効(intI) = gobjSyohn.mbln有効(intI) Or gobjSyohn.mbln有効(intI + 1)
+            gobjSyohn.mbln有効(intI + 1) = gobjSyohn.mbln有効(intI)
         Next
 
         strXml = Split(mXml画面定義.Xml帳票ヘッダーA & ",,,,,,,,", ",")

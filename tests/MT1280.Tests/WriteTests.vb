@@ -50,12 +50,12 @@ Public Class WriteTests
 
     <Fact>
     Public Sub NewUnticked_LeavesNewRowsAlone_UpdateWritesOnlyFlaggedColumns()
-        Dim frmMain As mFrmMT1280 = FncStart({"店舗=店舗,1,1,1,1,0,5", "商品=商品,1,2,0,1,1,13", "売価=売価,1,3,0,1,0,9"})
+        Dim frmMain As mFrmMT1280 = FncStart({"店舗=店舗,1,1,1,1,0,5", "商品=商品,1,2,0,1,1,13", "部門=部門,1,3,1,1,0,4", "売価=売価,1,4,0,1,0,9"})
         Try
             frmMain.chkNEW.Checked = False
-            SubRead(frmMain, FncCsv("1,4900000000023,300", "1,4900000000016,250"))
+            SubRead(frmMain, FncCsv("1,4900000000023,10,300", "1,4900000000016,10,250"))
             SubKey(frmMain, 12)
-            Assert.Equal({"4900000000016 チョコレート 250 220 120 132 100"}, FncRows("SELECT CD, NM, UKIN, UKINS, DKIN, DKINS, SIIRE FROM SYOHN WHERE CD IN (4900000000016, 4900000000023)"))
+            Assert.Equal({"4900000000016 チョコレート 250 275 120 132 100"}, FncRows("SELECT CD, NM, UKIN, UKINS, DKIN, DKINS, SIIRE FROM SYOHN WHERE CD IN (4900000000016, 4900000000023)"))
             Assert.Equal(1, gintTouroku_Co)
         Finally
             SubClose(frmMain)
