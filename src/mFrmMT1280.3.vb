@@ -783,6 +783,7 @@ Partial Public Class mFrmMT1280
                     ' Status 0 means a file was chosen. The result then depends on checking that
                     ' file.
                     FncCSV検索処理 = FncCSV_File_Cheak(.mstrCSV_Read_File_Name)
+                    If FncCSV検索処理 = True Then gstrIniCSV_READ_PATHLast = .mstrCSV_Read_Path
                 Case 1
                     With gobjCommDB
                         If .FncGET_MSG(21, 21) = True Then

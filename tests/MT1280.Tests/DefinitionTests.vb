@@ -56,6 +56,7 @@ Public Class DefinitionTests
         Assert.Equal(gstrWork, gstrDialogDir)
         SubKey(frmMain, 1)
         Assert.Contains("<XmlCSV_READ_PATH>" & gstrWork & "</XmlCSV_READ_PATH>", File.ReadAllText(Path.Combine(gstrIni, "初期設定.xml")))
+        Assert.Contains("<XmlCSV_READ_PATHLast>" & gstrWork & "</XmlCSV_READ_PATHLast>", File.ReadAllText(Path.Combine(gstrIni, "初期設定.xml")))
     End Sub
 
 End Class
