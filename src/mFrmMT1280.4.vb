@@ -175,6 +175,7 @@ Dim intRec As Integer
     CntFP.cntsubFP_Disp(6)
 
 
+Try
 Do Until objStreamReader.Peek() = -1 'ストリームの最後まで繰り返す
 
     strReadData = objStreamReader.ReadLine()
@@ -236,7 +237,9 @@ Do Until objStreamReader.Peek() = -1 'ストリームの最後まで繰り返す
 
 Loop
 
+Finally
 objStreamReader.Close()
+End Try
 
 
 End Function
@@ -334,8 +337,8 @@ Dim intcolam As Integer
         End If
     End If
 
-    ' Numeric must be checked first, because the zero and length checks call CLng and would throw
-    ' on text that is not numeric.
+    ' Numeric must be checked first, because the zero and length checks convert the text to a
+    ' number and would throw on text that is not numeric.
     If FncNumeric_check(strData, intNumeric) = True Then
         'チェック
         If FncZero_check(strData, intZero, intNumeric) = True Then
@@ -383,8 +386,8 @@ Private Function FncZero_check(ByVal strData As String, ByVal intZero As Integer
 
     If intNumeric = 1 Then
         If intZero = 1 Then
-            ' CLng rounds first, so a value such as "0.4" becomes 0 and is rejected as zero.
-            If CLng(strData) = 0 Then
+            ' The value is rounded first, so a value such as "0.4" becomes 0 and is rejected as zero.
+            If Math.Round(CDbl(strData)) = 0 Then
                 FncZero_check = False
             End If
         End If
@@ -413,7 +416,7 @@ Dim lngWKData As Long
         ' For numeric items intByte is a digit count, e.g. intByte = 5 gives a limit of 99999;
         ' only the upper bound is checked here.
         lngWKData = CLng(10 ^ intByte - 1)
-        If CLng(strData) > lngWKData Then
+        If Math.Round(CDbl(strData)) > lngWKData Then
             FncByte_check = False
 
         End If

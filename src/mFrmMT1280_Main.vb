@@ -598,7 +598,7 @@ Partial Public Class mFrmMT1280
             Else
 
                 ' Each ticked store is processed in turn for the same row; stores come from
-                ' gintTenpo(1) to gintTenpo(gintTenpo_max).
+                ' gintTenpo(1) to gintTenpo(gintTenpo_max), and a store that fails stops the rest.
                 For i = 1 To gintTenpo_max
                     .mintTenpo = gintTenpo(i)
 
@@ -628,6 +628,8 @@ Partial Public Class mFrmMT1280
                             gintTouroku_Co = gintTouroku_Co + 1
                         End If
                     End If
+
+                    If blnFlag = False Then Exit For
 
                 Next
 
@@ -727,6 +729,7 @@ Partial Public Class mFrmMT1280
 
                 End If
 
+                If blnFlag = False AndAlso .mtrnOracle IsNot Nothing AndAlso .mtrnOracle.Connection IsNot Nothing Then .mtrnOracle.Rollback()
 
                 ' ===== PG作成 2010/11/25 END   ======================================================
             Else
@@ -827,6 +830,7 @@ Partial Public Class mFrmMT1280
                         blnFlag = False
                     End If
                 End If
+                If blnFlag = False AndAlso .mtrnOracle.Connection IsNot Nothing Then .mtrnOracle.Rollback()
                 ' ===== PG作成 2010/11/25 END   ======================================================
             Else
                 blnFlag = False

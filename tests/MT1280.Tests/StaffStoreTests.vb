@@ -41,10 +41,7 @@ Public Class StaffStoreTests
     Public Sub J3_StoreSelection_TickedNamesAppearInLabel()
         Dim frmMain As mFrmMT1280 = FncStart()
         Try
-            SubAnswer(FncDo(Sub(frmDialog)
-                                FncControls(Of CheckedListBox)(frmDialog)(0).SetItemChecked(0, True)
-                                FncControls(Of CheckedListBox)(frmDialog)(0).SetItemChecked(2, True)
-                            End Sub))
+            SubAnswer(FncStores(0, 2))
             SubClick(frmMain.lblTenpo)
             Assert.Equal("本店,港店,", frmMain.lblTenpoNM.Text)
         Finally

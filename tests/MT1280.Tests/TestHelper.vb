@@ -190,6 +190,15 @@ Friend Module TestHelper
                End Function
     End Function
 
+    '店舗選択でintIndex番目の店舗にチェックを付け、OKを押す
+    Friend Function FncStores(ByVal ParamArray intIndex() As Integer) As Func(Of Form, Boolean)
+        Return FncDo(Sub(frmDialog)
+                         For Each intI As Integer In intIndex
+                             FncControls(Of CheckedListBox)(frmDialog)(0).SetItemChecked(intI, True)
+                         Next
+                     End Sub)
+    End Function
+
     Friend Sub SubClose(ByVal frmMain As mFrmMT1280)
         frmMain.Close()
         frmMain.Dispose()

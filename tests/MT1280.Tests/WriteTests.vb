@@ -35,10 +35,7 @@ Public Class WriteTests
                                              "9,4900000000023,クッキー,10,100,0,300,0,180", "9,4900000000030,ガム,10,100,110,0,0,50")
         Try
             Assert.Equal({"対象店舗が設定されていません。"}, gstrMessages)
-            SubAnswer(FncDo(Sub(frmDialog)
-                                FncControls(Of CheckedListBox)(frmDialog)(0).SetItemChecked(1, True)
-                                FncControls(Of CheckedListBox)(frmDialog)(0).SetItemChecked(2, True)
-                            End Sub))
+            SubAnswer(FncStores(1, 2))
             SubClick(frmMain.lblTenpo)
             SubKey(frmMain, 12)
             Assert.Equal({"2 4900000000023", "2 4900000000030", "3 4900000000023", "3 4900000000030"},
@@ -110,6 +107,24 @@ Public Class WriteTests
             Assert.Equal({"実行中にエラーが発生しました。", "実行中にエラーが発生しました。"}, gstrMessages)
             Assert.Empty(FncRows("SELECT CD FROM SSYOHN"))
         Finally
+            SubClose(frmMain)
+        End Try
+    End Sub
+
+    'The send file refuses store 1: the row stops there and is reported, store 2 is not written
+    <Fact>
+    Public Sub FailedStore_StopsTheRow_AndIsReported()
+        Dim frmMain As mFrmMT1280 = FncStart(gstrItem.Skip(1).Concat({"店舗=店舗,0,1,1,1,0,5"}).ToArray(),
+                                             strSQL:="ALTER TABLE SSYOHN ADD CONSTRAINT SSYOHN_NOT1 CHECK (TENPO <> 1);")
+        Try
+            SubAnswer(FncStores(0, 1))
+            SubClick(frmMain.lblTenpo)
+            SubRead(frmMain, FncCsv("9,4900000000023,クッキー,10,100,0,300,0,180"))
+            SubKey(frmMain, 12)
+            Assert.Equal({"実行中にエラーが発生しました。"}, gstrMessages)
+            Assert.Empty(FncRows("SELECT CD FROM SYOHN WHERE TENPO = 2"))
+        Finally
+            SubSQL("ALTER TABLE SSYOHN DROP CONSTRAINT SSYOHN_NOT1")
             SubClose(frmMain)
         End Try
     End Sub
