@@ -71,7 +71,7 @@ Namespace clsCommDB
         Public mstrCSV_Read_Title As String
         Public mstrCSV_Read_Path As String
         Public mstrCSV_Read_File_Name As String
-        Public mstrCSV_Raed_Name As String
+        Public mstrCSV_Read_Name As String
         Public mintCSV_Read_Status As Integer       '0:選択 1:取消 2:ファイル無し 3:エラー
 
         Private mobjIniSerializer As New XmlSerializer(GetType(XmlIniData))
@@ -227,7 +227,7 @@ Namespace clsCommDB
         Public Sub pfcCSV_READ_Main()
             Try
                 Using dlgOpen As New OpenFileDialog With {.Title = mstrCSV_Read_Title, .InitialDirectory = mstrCSV_Read_Path,
-                                                          .FileName = mstrCSV_Raed_Name, .Filter = "CSVファイル(*.csv)|*.csv;*.CSV|すべてのファイル(*.*)|*.*"}
+                                                          .FileName = mstrCSV_Read_Name, .Filter = "CSVファイル(*.csv)|*.csv;*.CSV|すべてのファイル(*.*)|*.*"}
                     If dlgOpen.ShowDialog() <> DialogResult.OK Then
                         mintCSV_Read_Status = 1
                         Exit Sub

@@ -1,7 +1,7 @@
 '========================================================================================
 '   ヘッダーパネル : 0 タイトル 1 名称 2 バージョン 3～9 店舗、端末、担当者
 '========================================================================================
-Namespace cntHaedPanel
+Namespace cntHeadPanel
 
     Public Class cntHeadPanel
         Inherits System.Windows.Forms.UserControl

@@ -61,7 +61,7 @@ Partial Public Class mFrmMT1280
     Private Sub InitializeComponent()
         Me.CntFP = New cntFkeyPanel.cntFkeyPanel
         Me.lblMemo1 = New System.Windows.Forms.Label
-        Me.CntHP = New cntHaedPanel.cntHeadPanel
+        Me.CntHP = New cntHeadPanel.cntHeadPanel
         Me.lbl処理区分 = New System.Windows.Forms.Label
         Me.txtCSV_File = New System.Windows.Forms.TextBox
         Me.lblTiTle = New System.Windows.Forms.Label
@@ -394,7 +394,7 @@ Partial Public Class mFrmMT1280
     End Sub
     Friend WithEvents CntFP As cntFkeyPanel.cntFkeyPanel
     Friend WithEvents lblMemo1 As System.Windows.Forms.Label
-    Friend WithEvents CntHP As cntHaedPanel.cntHeadPanel
+    Friend WithEvents CntHP As cntHeadPanel.cntHeadPanel
     Friend WithEvents lbl処理区分 As System.Windows.Forms.Label
     Friend WithEvents txtCSV_File As System.Windows.Forms.TextBox
     Friend WithEvents lblTiTle As System.Windows.Forms.Label

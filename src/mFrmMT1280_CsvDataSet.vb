@@ -11,14 +11,14 @@ Partial Public Class mFrmMT1280
     ''' path leaves the result True, so a bad value shows up only as mintERR = 1 and a note added to
     ''' mstrErr. A column number with no Case is ignored.
     ''' </summary>
-    Private Function FncFncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
+    Private Function FncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
         '処理概要：ＣＳＶデータをメモリー上に割当て
-        '関数名　：Private Function FncFncCSV_Data_Set(intLine as integer, intXml as integer, strData as string) As Boolean
+        '関数名　：Private Function FncCSV_Data_Set(intLine as integer, intXml as integer, strData as string) As Boolean
         '戻り値　：True=正常、False=条件付エラー
         '引数　　：strData = 読込データ
         '＊＊＊＊終了＊＊＊＊
 
-        FncFncCSV_Data_Set = True
+        FncCSV_Data_Set = True
 
         ' Stays empty for intXml 90 and above, so the notes made by those control codes carry no
         ' item name.

@@ -11,12 +11,12 @@ Partial Public Class mFrmMT1280
     '**********************************************
     'CSVファイルチェック
     '**********************************************
-    Private Function FncCSV_File_Cheak(ByVal strFile As String) As Boolean
+    Private Function FncCSV_File_Check(ByVal strFile As String) As Boolean
 
 Dim objStreamReader As StreamReader
 Dim strReadData As String
 Dim strRetuData() As String
-Dim intColamCo As Integer
+Dim intColumnCo As Integer
 Dim StrMsg As String
 
 Dim blnFND As Boolean
@@ -28,7 +28,7 @@ Dim intWk As Integer
     '変数初期化
     objStreamReader = New StreamReader(strFile, System.Text.Encoding.Default)
 
-    FncCSV_File_Cheak = True
+    FncCSV_File_Check = True
 
     intLine = 0
     Do Until objStreamReader.Peek() = -1 'ストリームの最後まで繰り返す
@@ -42,7 +42,7 @@ Dim intWk As Integer
                 If strRetuData(0).Trim = gstr種別.Trim Then
                 Else
                     MsgBox("ファイルの種別が違います。")
-                    FncCSV_File_Cheak = False
+                    FncCSV_File_Check = False
                     Exit Do
                 End If
             End If
@@ -52,7 +52,7 @@ Dim intWk As Integer
             If gint1LineFlag > 0 Or gint2LineFlag > 0 Then
             Else
                 ' Only a minimum column count is enforced; extra columns pass.
-                If strRetuData.Length < gintMax_colam Then
+                If strRetuData.Length < gintMax_Column Then
 
                     StrMsg = ""
                     StrMsg = "ファイルフォーマットエラーがありました" & vbCrLf & vbCrLf
@@ -61,7 +61,7 @@ Dim intWk As Integer
 
                     MsgBox(StrMsg)
 
-                    FncCSV_File_Cheak = False
+                    FncCSV_File_Check = False
                     Exit Do
 
                 End If
@@ -74,7 +74,7 @@ Dim intWk As Integer
             If gint1LineFlag > 0 And gint2LineFlag > 0 Then
             Else
 
-                If strRetuData.Length < gintMax_colam Then
+                If strRetuData.Length < gintMax_Column Then
 
                     StrMsg = ""
                     StrMsg = "ファイルフォーマットエラーがありました" & vbCrLf & vbCrLf
@@ -83,7 +83,7 @@ Dim intWk As Integer
 
                     MsgBox(StrMsg)
 
-                    FncCSV_File_Cheak = False
+                    FncCSV_File_Check = False
                     Exit Do
 
                 End If
@@ -92,7 +92,7 @@ Dim intWk As Integer
         End If
 
         If intLine > 2 Then
-            If strRetuData.Length < gintMax_colam Then
+            If strRetuData.Length < gintMax_Column Then
 
                 StrMsg = ""
                 StrMsg = "ファイルフォーマットエラーがありました" & vbCrLf & vbCrLf
@@ -101,7 +101,7 @@ Dim intWk As Integer
 
                 MsgBox(StrMsg)
 
-                FncCSV_File_Cheak = False
+                FncCSV_File_Check = False
                 Exit Do
 
             End If
@@ -113,7 +113,7 @@ Dim intWk As Integer
     objStreamReader.Close()
 
 
-    If FncCSV_File_Cheak = True Then
+    If FncCSV_File_Check = True Then
         '前工程で使用するため
         gstrCSV_File_Name = strFile
 
@@ -130,7 +130,7 @@ Dim intWk As Integer
         If intLine < 1 Then
             MsgBox("有効なデーターがありません。")
 
-            FncCSV_File_Cheak = False
+            FncCSV_File_Check = False
         Else
             gstrCSV_File_Co = intLine
         End If
@@ -184,7 +184,7 @@ Do Until objStreamReader.Peek() = -1 'ストリームの最後まで繰り返す
 
     intLine = intLine + 1    '行数
 
-    ' Line skipping must match FncCSV_File_Cheak, so that intRec ends at gstrCSV_File_Co.
+    ' Line skipping must match FncCSV_File_Check, so that intRec ends at gstrCSV_File_Co.
     If intLine = 1 Then
         If gint1LineFlag > 0 Or gint2LineFlag > 0 Then
         Else
@@ -259,7 +259,7 @@ Dim intByte As Integer
 
 
 Dim intXml As Integer
-Dim intcolam As Integer
+Dim intColumn As Integer
 
 
     '前処理
@@ -271,15 +271,15 @@ Dim intcolam As Integer
 
     strRetuData = Split(strData, ",")
 
-    ' Field indexes up to gintMax_colam - 1 are present because FncCSV_File_Cheak rejects any file
+    ' Field indexes up to gintMax_Column - 1 are present because FncCSV_File_Check rejects any file
     ' with a shorter row.
-    For intcolam = 0 To gintMax_colam - 1
+    For intColumn = 0 To gintMax_Column - 1
 
         For intXml = 2 To 80
             If gudt項目Data(intXml).intFlag = 1 Then
-                ' intColam is 1-based, so column 0 of the row matches items whose intColam is 1.
-                If gudt項目Data(intXml).intColam = intcolam + 1 Then
-                    If FncCSV_Data_Check_Main(intLine, intXml, strRetuData(intcolam).Trim) = True Then
+                ' intColumn is 1-based, so column 0 of the row matches items whose intColumn is 1.
+                If gudt項目Data(intXml).intColumn = intColumn + 1 Then
+                    If FncCSV_Data_Check_Main(intLine, intXml, strRetuData(intColumn).Trim) = True Then
                     Else
                         FncCSV_Data_処理 = False
                         Exit For
@@ -316,7 +316,7 @@ Dim intZero As Integer
 Dim intByte As Integer
 
 
-Dim intcolam As Integer
+Dim intColumn As Integer
 
 
     '前処理
@@ -345,21 +345,21 @@ Dim intcolam As Integer
         'チェック
             If FncByte_check(strData, intByte, intNumeric) = True Then
         'チェック
-                FncFncCSV_Data_Set(intLine, intXml, strData)
+                FncCSV_Data_Set(intLine, intXml, strData)
             Else
-                    FncFncCSV_Data_Set(intLine, 90, "1")
-                    FncFncCSV_Data_Set(intLine, 91, strItem & "(B)")
+                    FncCSV_Data_Set(intLine, 90, "1")
+                    FncCSV_Data_Set(intLine, 91, strItem & "(B)")
             End If
         Else
-                FncFncCSV_Data_Set(intLine, 90, "1")
-                FncFncCSV_Data_Set(intLine, 91, strItem & "(Z)")
+                FncCSV_Data_Set(intLine, 90, "1")
+                FncCSV_Data_Set(intLine, 91, strItem & "(Z)")
         End If
     Else
             ' A failed check does not stop the import: items 90 and 91 of the record are set, and
             ' this function still returns True, so the row counts as rejected and reading
             ' continues.
-            FncFncCSV_Data_Set(intLine, 90, "1")
-              FncFncCSV_Data_Set(intLine, 91, strItem & "(N)")
+            FncCSV_Data_Set(intLine, 90, "1")
+              FncCSV_Data_Set(intLine, 91, strItem & "(N)")
     End If
 
 End Function

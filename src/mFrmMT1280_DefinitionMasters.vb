@@ -11,7 +11,7 @@ Partial Public Class mFrmMT1280
 
         Fnc項目Data.strName = strItem(1)
         Fnc項目Data.intFlag = CInt(Val(strItem(2)))
-        Fnc項目Data.intColam = CInt(Val(strItem(3)))
+        Fnc項目Data.intColumn = CInt(Val(strItem(3)))
         Fnc項目Data.intCheck = CInt(Val(strItem(4)))
         Fnc項目Data.intNumeric = CInt(Val(strItem(5)))
         Fnc項目Data.intZero = CInt(Val(strItem(6)))
@@ -20,7 +20,7 @@ Partial Public Class mFrmMT1280
 
     ''' <summary>
     ''' Puts mXml画面定義 into effect: gudt項目Data(0) from the title (its column is the staff master
-    ''' opened by Shift+F1), the kind and header lines, items 2 to 77, gintMax_colam, the report
+    ''' opened by Shift+F1), the kind and header lines, items 2 to 77, gintMax_Column, the report
     ''' header, and gobjSyohn.mbln有効 so that an update writes only the columns the CSV carries
     ''' (both halves of a price pair one of whose columns it carries).
     ''' </summary>
@@ -46,12 +46,12 @@ Partial Public Class mFrmMT1280
                       .Xml在庫上代, .Xml自由1, .Xml緊急登録, .Xml削除日, .Xml発注点, .Xml適正在庫}
         End With
 
-        gintMax_colam = 0
+        gintMax_Column = 0
         For intI = 2 To 77
             gudt項目Data(intI) = Fnc項目Data(strXml(intI - 2))
             gobjSyohn.mbln有効(intI) = (gudt項目Data(intI).intFlag = 1)
-            If gudt項目Data(intI).intFlag = 1 And gudt項目Data(intI).intColam > gintMax_colam Then
-                gintMax_colam = gudt項目Data(intI).intColam
+            If gudt項目Data(intI).intFlag = 1 And gudt項目Data(intI).intColumn > gintMax_Column Then
+                gintMax_Column = gudt項目Data(intI).intColumn
             End If
         Next
         '売価・原価の対は片方が対象なら両方を書く(残りはSubudtSyohn_To_gobjSyohnが計算する)

@@ -304,11 +304,11 @@ Partial Public Class mFrmMT1280
 #Region "マスター呼出処理"
     Private Sub subHome_Key_Down(ByVal intTag As Integer)
 
-        Dim ColumNo As Integer
+        Dim ColumnNo As Integer
 
         ' intTag indexes gudt項目Data, and that entry's column number selects which master the
         ' lookup form opens. Tag 0 is used for the staff lookup.
-        ColumNo = gudt項目Data(intTag).intColam
+        ColumnNo = gudt項目Data(intTag).intColumn
 
         Dim mFrm As New frmMASTER_GET.mfrmMASTER_GET
 
@@ -327,7 +327,7 @@ Partial Public Class mFrmMT1280
             .mlngInCond2_From = 0
             .mlngInCond2_To = 0
 
-            .mintInMaster = ColumNo
+            .mintInMaster = ColumnNo
             .mintInKaisya = gintIni会社
 
             ' The flag stays True unless a staff code is chosen, so subTANTO_Get only checks a
@@ -768,10 +768,10 @@ Partial Public Class mFrmMT1280
             ' By default the dialog lists every CSV file. System type 1 offers a fixed file name
             ' instead.
             .mstrCSV_Read_File_Name = "*.CSV"
-            .mstrCSV_Raed_Name = "*.CSV"
+            .mstrCSV_Read_Name = "*.CSV"
 
             If .gintSYS_TYPE = 1 Then
-                .mstrCSV_Raed_Name = "商品CSV取込_MT1280.csv"
+                .mstrCSV_Read_Name = "商品CSV取込_MT1280.csv"
             End If
 
             .mstrCSV_Read_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "_" & gstrPGMID & ".csv"
@@ -782,7 +782,7 @@ Partial Public Class mFrmMT1280
                 Case 0
                     ' Status 0 means a file was chosen. The result then depends on checking that
                     ' file.
-                    FncCSV検索処理 = FncCSV_File_Cheak(.mstrCSV_Read_File_Name)
+                    FncCSV検索処理 = FncCSV_File_Check(.mstrCSV_Read_File_Name)
                     If FncCSV検索処理 = True Then gstrIniCSV_READ_PATHLast = .mstrCSV_Read_Path
                 Case 1
                     With gobjCommDB

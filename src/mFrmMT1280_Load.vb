@@ -344,7 +344,7 @@ Partial Public Class mFrmMT1280
         End If
     End Sub
 
-    Private Sub subForcus実行(ByVal intTabIndex As Integer)
+    Private Sub subFocus実行(ByVal intTabIndex As Integer)
 
     End Sub
 

@@ -10,7 +10,7 @@ Module mdlMT1280
     Public Structure udt項目Data
         Public strName As String            '項目名
         Public intFlag As Integer           '1:対象
-        Public intColam As Integer          'CSVのカラム(1～)
+        Public intColumn As Integer         'CSVのカラム(1～)
         Public intCheck As Integer          '1:マスタチェック
         Public intNumeric As Integer        '1:数値
         Public intZero As Integer           '1:ゼロ不可
@@ -198,7 +198,7 @@ Module mdlMT1280
     Public gint1LineFlag As Integer         '種別の行
     Public gint2LineFlag As Integer         'ヘッドの行
     Public gstr種別 As String
-    Public gintMax_colam As Integer
+    Public gintMax_Column As Integer
 #End Region
 
 #Region "処理データ"
