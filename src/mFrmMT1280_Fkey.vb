@@ -70,8 +70,8 @@ Partial Public Class mFrmMT1280
                 '==========================================
                 ' ＰＤＦファイルの作成
                 '==========================================
-                intRet = subPDFFile_Out()
-                ' The report dialog opens only when subPDFFile_Out returns 0.
+                intRet = FncPDFFile_Out()
+                ' The report dialog opens only when FncPDFFile_Out returns 0.
                 If intRet = 0 Then
                     '印刷前事前処理
                     gintPrintType = 3
@@ -661,13 +661,13 @@ Partial Public Class mFrmMT1280
     Private Function fncCSV_Write_Item() As Boolean
 
         Dim intCo As Integer
-        Dim intRet As Boolean
-        Dim lngI As Integer
+        Dim blnRet As Boolean
+        Dim intI As Integer
 
         Dim strWrite As String
 
         intCo = 0
-        intRet = True
+        blnRet = True
 
         ' Element 0 is not used. Rows run from 1 to Length - 1, so that is the bar maximum.
         Me.CntFP.mcntFPintPbar(0) = gudtSYOHN.Length - 1      'プログレスバー　最大値
@@ -675,52 +675,52 @@ Partial Public Class mFrmMT1280
         Me.CntFP.cntsubFP_Disp(6)
 
 
-        For lngI = 1 To gudtSYOHN.Length - 1
-            With gudtSYOHN(lngI)
+        For intI = 1 To gudtSYOHN.Length - 1
+            With gudtSYOHN(intI)
                 strWrite = ""
                 ' Only rows with a nonzero error code are written. The first column is the row's
                 ' index in gudtSYOHN.
                 If .mintERR <> 0 Then             'エラーあり
-                    strWrite = strWrite & Format(lngI, "#0") & ","
+                    strWrite = strWrite & Format(intI, "#0") & ","
 
                     If gudt項目Data(2).intFlag = 1 Then
-                        strWrite = strWrite & Format(gudtSYOHN(lngI).mintTENPO, "#0") & ","
+                        strWrite = strWrite & Format(gudtSYOHN(intI).mintTENPO, "#0") & ","
                     Else
                         strWrite = strWrite
                     End If
 
                     If gudt項目Data(8).intFlag = 1 Then
-                        strWrite = strWrite & Format(gudtSYOHN(lngI).mintBUMON, "#0") & ","
+                        strWrite = strWrite & Format(gudtSYOHN(intI).mintBUMON, "#0") & ","
                     Else
                         strWrite = strWrite
                     End If
 
-                    strWrite = strWrite & Format(gudtSYOHN(lngI).mlngCD, "#0") & ","
-                    strWrite = strWrite & gudtSYOHN(lngI).mstrNM & ","
-                    strWrite = strWrite & gudtSYOHN(lngI).mstrErr & ","
+                    strWrite = strWrite & Format(gudtSYOHN(intI).mlngCD, "#0") & ","
+                    strWrite = strWrite & gudtSYOHN(intI).mstrNM & ","
+                    strWrite = strWrite & gudtSYOHN(intI).mstrErr & ","
 
                     If FncCSV_Write(strWrite) = False Then
-                        intRet = False
+                        blnRet = False
                         ' Leaving here without assigning the function's result makes it return
                         ' False, which stops the caller before the path is remembered.
                         Exit Function
                     End If
 
-                    Me.CntFP.mcntFPintPbar(1) = lngI
+                    Me.CntFP.mcntFPintPbar(1) = intI
                     Me.CntFP.cntsubFP_Disp(6)
                 End If
             End With
         Next
-        ' After the loop, lngI is one past the last index. For example, 101 elements loop over 1
-        ' to 100, leave lngI at 101, and set the bar to 100.
-        Me.CntFP.mcntFPintPbar(1) = lngI - 1
+        ' After the loop, intI is one past the last index. For example, 101 elements loop over 1
+        ' to 100, leave intI at 101, and set the bar to 100.
+        Me.CntFP.mcntFPintPbar(1) = intI - 1
         Me.CntFP.cntsubFP_Disp(6)
         Me.CntFP.Refresh()
 
         '==========================================
         'データ出力
         '==========================================
-        fncCSV_Write_Item = intRet
+        fncCSV_Write_Item = blnRet
 
 
     End Function

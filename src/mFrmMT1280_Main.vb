@@ -13,21 +13,21 @@ Partial Public Class mFrmMT1280
 
         Dim blnFlag As Boolean = True
 
-        Dim dtbRow As DataRow = Nothing
+        Dim drRow As DataRow = Nothing
 
-        Dim strKEY(0) As Object
+        Dim objKEY(0) As Object
 
         ' Code 0 means no staff was entered and is accepted without a lookup.
         If lngCD = 0 Then
             Return blnFlag
         End If
 
-        strKEY(0) = lngCD
+        objKEY(0) = lngCD
 
         ' Rows.Find needs gdtbTanto to have a primary key; the single key value is the staff code.
-        dtbRow = gdtbTanto.Rows.Find(strKEY)
+        drRow = gdtbTanto.Rows.Find(objKEY)
 
-        If dtbRow Is Nothing Then
+        If drRow Is Nothing Then
             blnFlag = False
         End If
 
@@ -46,23 +46,23 @@ Partial Public Class mFrmMT1280
 
         Dim blnFlag As Boolean = True
 
-        Dim dtbRow As DataRow = Nothing
+        Dim drRow As DataRow = Nothing
 
-        Dim strKEY(1) As Object
+        Dim objKEY(1) As Object
 
         ' A sub code of 0 is accepted whatever the main code is.
         If intSub = 0 Then
             Return blnFlag
         End If
 
-        strKEY(0) = intMain
-        strKEY(1) = intSub
+        objKEY(0) = intMain
+        objKEY(1) = intSub
 
         ' The key is the main and sub code pair, so gdtbSname needs a two-column primary key in
         ' that order.
-        dtbRow = gdtbSname.Rows.Find(strKEY)
+        drRow = gdtbSname.Rows.Find(objKEY)
 
-        If dtbRow Is Nothing Then
+        If drRow Is Nothing Then
             blnFlag = False
         End If
 
@@ -302,7 +302,7 @@ Partial Public Class mFrmMT1280
     'ＰＤＦファイル出力処理
     '   返り値      :   Integer - 0:正常終了  1:対象ファイル無し  2:ファイル存在
     '------------------------------------------------------------------
-    Private Function subPDFFile_Out() As Integer
+    Private Function FncPDFFile_Out() As Integer
 
         Dim intRtn As Integer
 
@@ -468,7 +468,7 @@ Partial Public Class mFrmMT1280
         '①エラーで無い データ分 更新/登録
         '------------------------------------------------
         Dim intMax As Integer
-        Dim lngLine_Cnt As Integer
+        Dim intLine_Cnt As Integer
         Dim blnFlag As Boolean
 
         '読込件数
@@ -484,18 +484,18 @@ Partial Public Class mFrmMT1280
         CntFP.cntsubFP_Disp(6)                  'ﾌﾟﾛｸﾞﾚｽﾊﾞｰ表示
 
         ' Rows are 1-based, from 1 up to the read count shown on screen.
-        For lngLine_Cnt = 1 To intMax
+        For intLine_Cnt = 1 To intMax
 
             'データセット済み？
-            If gudtSYOHN(lngLine_Cnt).mintERR = 0 Then
+            If gudtSYOHN(intLine_Cnt).mintERR = 0 Then
 
                 gintWrite_Co = gintWrite_Co + 1
-                blnFlag = FncWrite_Item_main(lngLine_Cnt)
+                blnFlag = FncWrite_Item_main(intLine_Cnt)
 
                 If blnFlag = True Then
 
                     If gintHinban_Syori = 1 Then
-                        blnFlag = FncHinban_Write(lngLine_Cnt)
+                        blnFlag = FncHinban_Write(intLine_Cnt)
                     End If
 
                 End If
@@ -524,7 +524,7 @@ Partial Public Class mFrmMT1280
             End If
 
             '処理件数セット
-            CntFP.mcntFPintPbar(1) = lngLine_Cnt
+            CntFP.mcntFPintPbar(1) = intLine_Cnt
             '処理件数表示
             CntFP.cntsubFP_Disp(6)
 
