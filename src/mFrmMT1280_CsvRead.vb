@@ -16,14 +16,9 @@ Partial Public Class mFrmMT1280
 Dim objStreamReader As StreamReader
 Dim strReadData As String
 Dim strRetuData() As String
-Dim intColumnCo As Integer
 Dim StrMsg As String
 
-Dim blnFND As Boolean
 Dim intLine As Integer
-Dim blnFlag As Boolean
-Dim intXml As Integer
-Dim intWk As Integer
 
     '変数初期化
     objStreamReader = New StreamReader(strFile, System.Text.Encoding.Default)
@@ -150,7 +145,6 @@ Dim objStreamReader As StreamReader
 Dim strReadData As String
 Dim strRetuData() As String
 
-Dim blnFlag As Boolean
 Dim intLine As Integer
 Dim intRec As Integer
 
@@ -248,14 +242,8 @@ End Function
 'データ項目チェック
 '***********************************************
 Private Function FncCSV_Data_処理(ByVal strData As String, ByVal intLine As Integer) As Boolean
-Dim objStreamReader As StreamReader
-Dim strReadData As String
 Dim strRetuData() As String
 
-Dim strWord As String
-Dim intNumeric As Integer
-Dim intZero As Integer
-Dim intByte As Integer
 
 
 Dim intXml As Integer
@@ -305,18 +293,13 @@ Dim intColumn As Integer
 End Function
 
 Private Function FncCSV_Data_Check_Main(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
-Dim objStreamReader As StreamReader
-Dim strReadData As String
-Dim strRetuData() As String
 
-Dim strWord As String
 Dim strItem As String
 Dim intNumeric As Integer
 Dim intZero As Integer
 Dim intByte As Integer
 
 
-Dim intColumn As Integer
 
 
     '前処理
@@ -365,7 +348,6 @@ Dim intColumn As Integer
 End Function
 
 Private Function FncNumeric_check(ByVal strData As String, ByVal intNumeric As Integer) As Boolean
-    Dim blnDataChack As Boolean
 
     FncNumeric_check = True
 

@@ -121,7 +121,6 @@ Partial Public Class mFrmMT1280
                 Fkey(8) = False
                 Fkey(9) = False
                 Fkey(10) = True
-                Fkey(9) = False
                 Fkey(11) = False
                 Fkey(12) = False
                 Fkey(13) = False
@@ -392,7 +391,6 @@ Partial Public Class mFrmMT1280
 
         Dim lngTANTO As Long        '商品担当者
         Dim blnRet As Boolean       '返り値
-        Dim blnFlag As Boolean      '処理区分
 
         ' The error flag is set on entry, and only subTANTO_OK clears it.
         mblnERR_On = True
@@ -638,8 +636,8 @@ Partial Public Class mFrmMT1280
         strWrite = strWrite & gudt帳票ヘッダー項目Data(intI).mstrHeaderNm1 & ","
         ' The store column (item 2) and department column (item 8) appear only when their flag is
         ' 1. The same flags decide those columns in each data row.
-        If gudt項目Data(2).intFlag = 1 Then strWrite = strWrite & gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2 & "," Else strWrite = strWrite
-        If gudt項目Data(8).intFlag = 1 Then strWrite = strWrite & gudt帳票ヘッダー項目Data(intI).mstrHeaderNm3 & "," Else strWrite = strWrite
+        If gudt項目Data(2).intFlag = 1 Then strWrite = strWrite & gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2 & ","
+        If gudt項目Data(8).intFlag = 1 Then strWrite = strWrite & gudt帳票ヘッダー項目Data(intI).mstrHeaderNm3 & ","
         strWrite = strWrite & gudt帳票ヘッダー項目Data(intI).mstrHeaderNm4 & ","
         strWrite = strWrite & gudt帳票ヘッダー項目Data(intI).mstrHeaderNm5 & ",,"
         strWrite = strWrite & gudt帳票ヘッダー項目Data(intI).mstrHeaderNm6 & ","
@@ -685,14 +683,10 @@ Partial Public Class mFrmMT1280
 
                     If gudt項目Data(2).intFlag = 1 Then
                         strWrite = strWrite & Format(gudtSYOHN(intI).mintTENPO, "#0") & ","
-                    Else
-                        strWrite = strWrite
                     End If
 
                     If gudt項目Data(8).intFlag = 1 Then
                         strWrite = strWrite & Format(gudtSYOHN(intI).mintBUMON, "#0") & ","
-                    Else
-                        strWrite = strWrite
                     End If
 
                     strWrite = strWrite & Format(gudtSYOHN(intI).mlngCD, "#0") & ","

@@ -320,10 +320,6 @@ Partial Public Class mFrmMT1280
         'PDFファイル書出し呼び出し
         gobjCommDB.pfcCSV_Write_Main()
 
-        'PDFファイルＰＳ名をセット
-        Dim strPDFName_Path As String
-        strPDFName_Path = gobjCommDB.mstrCSV_Write_File_Name
-
         '帳票InstanceとPDFファイル書出しのResult値を取得
         intRtn = gobjCommDB.mintCSV_Write_Status
 
@@ -331,56 +327,40 @@ Partial Public Class mFrmMT1280
         'Result値
         Select Case intRtn
             Case 0          '正常終了時、ファイル出力メッセージをセット
-                Dim ww_objComDB As clsCommDB.mclsCommDB
-
-                ww_objComDB = gobjCommDB
-                If ww_objComDB.FncGET_MSG(29, 29) = True Then
+                If gobjCommDB.FncGET_MSG(29, 29) = True Then
                     '出力完了メッセージ
-                    CntFP.mcntFPstrMsg = ww_objComDB.mstrMsg_1
+                    CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1
 
                 End If
-                ww_objComDB = Nothing
 
                 'フッターにメッセージ表示
                 CntFP.cntsubFP_Disp(5)
 
             Case 1          'キャンセル時、キャンセルメッセージをセット
-                Dim wObjComDB As clsCommDB.mclsCommDB
-
-                wObjComDB = gobjCommDB
-                If wObjComDB.FncGET_MSG(21, 21) = True Then
+                If gobjCommDB.FncGET_MSG(21, 21) = True Then
                     '取消し完了メッセージ
-                    CntFP.mcntFPstrMsg = wObjComDB.mstrMsg_1
+                    CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1
 
                 End If
                 'フッターにメッセージ表示
                 CntFP.cntsubFP_Disp(5)
-                wObjComDB = Nothing
 
             Case 2          '同名ファイル存在時、エラーメッセージをセット
-                Dim wObjComDB As clsCommDB.mclsCommDB
-
-                wObjComDB = gobjCommDB
-                If wObjComDB.FncGET_MSG(22, 22) = True Then
+                If gobjCommDB.FncGET_MSG(22, 22) = True Then
                     '削除失敗メッセージ
-                    CntFP.mcntFPstrMsg = wObjComDB.mstrMsg_1
+                    CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1
 
                 End If
                 'フッターにメッセージ表示
                 CntFP.cntsubFP_Disp(5)
-                wObjComDB = Nothing
 
             Case Else       'その他エラー時、汎用エラーメッセージをセット
-                Dim wObjComDB As clsCommDB.mclsCommDB
-
-                wObjComDB = gobjCommDB
-                If wObjComDB.FncGET_MSG(20, 20) = True Then
+                If gobjCommDB.FncGET_MSG(20, 20) = True Then
                     '汎用エラーメッセージ
-                    CntFP.mcntFPstrMsg = wObjComDB.mstrMsg_1
+                    CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1
                 End If
                 'フッターにメッセージ表示
                 CntFP.cntsubFP_Disp(5)
-                wObjComDB = Nothing
 
         End Select
 
@@ -422,7 +402,6 @@ Partial Public Class mFrmMT1280
                 With gFrm店舗選択
 
                     Dim volCnt_W As Integer
-                    Dim ww_店舗コード As Integer
 
                     '店舗数作成（最大数も含む）
                     gintTenpo_max = 0
@@ -433,12 +412,10 @@ Partial Public Class mFrmMT1280
                         '       1,2,3,5....120,121,122,123
                         If .mudtTENPO_SET(volCnt_W).blnTSEL = True Then
 
-                            ww_店舗コード = .mudtTENPO_SET(volCnt_W).intCd
-
                             gintTenpo_max = gintTenpo_max + 1
                             ReDim Preserve gintTenpo(gintTenpo_max)
 
-                            gintTenpo(gintTenpo_max) = ww_店舗コード
+                            gintTenpo(gintTenpo_max) = .mudtTENPO_SET(volCnt_W).intCd
 
                         End If
                     Next

@@ -146,11 +146,9 @@ Partial Public Class mFrmMT1280
 
         Dim intMAKER As Integer
         Dim strHINBAN As String
-        Dim strHINBAN_BAK As String
 
         FncHinban_Write_Insert = True
 
-        strHINBAN_BAK = ""
         intMAKER = gudtSYOHN(intLine).mintMAKER
         strHINBAN = Trim(gudtSYOHN(intLine).mstrHINBAN)
 
@@ -180,12 +178,10 @@ Partial Public Class mFrmMT1280
     Private Function FncHinban_Write_UpDate(ByVal intLine As Integer) As Boolean
         Dim intMAKER As Integer
         Dim strHINBAN As String
-        Dim strHINBAN_BAK As String
         Dim intLP As Integer
 
         FncHinban_Write_UpDate = True
 
-        strHINBAN_BAK = ""
         intMAKER = gudtSYOHN(intLine).mintMAKER
         strHINBAN = Trim(gudtSYOHN(intLine).mstrHINBAN)
 
