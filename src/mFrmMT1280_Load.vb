@@ -338,8 +338,8 @@ Partial Public Class mFrmMT1280
         If e.KeyCode = Keys.ShiftKey Then
             ' Holding Shift shows page 2, the Shift layer, and KeyUp shows page 1 again.
             Call Me.CntFP.cntsubFP_Disp(2)      'ボタンff
-        ElseIf 112 <= e.KeyCode And e.KeyCode <= 135 Then
-            Call Me.CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
+        ElseIf Keys.F1 <= e.KeyCode And e.KeyCode <= Keys.F24 Then
+            Call Me.CntFP.cntFkey_Down_Chk(e.KeyCode - Keys.F1 + 1)
         ElseIf e.KeyCode = Keys.Home Then
         End If
     End Sub
