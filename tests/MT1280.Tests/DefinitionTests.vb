@@ -1,4 +1,4 @@
-'J11 F9 定義確認、J12 Shift+F9 定義変更、J13 Shift+F5 設定
+'F9 定義確認、Shift+F9 定義変更、Shift+F5 設定
 Public Class DefinitionTests
 
     Private Shared ReadOnly gstrItem() As String = {"種別=SYOHIN,1,0,0,0,0,0", "商品=商品,1,1,0,1,1,13", "漢字=商品名,1,2,0,0,0,20", "部門=部門,1,3,1,1,0,4"}
@@ -8,7 +8,7 @@ Public Class DefinitionTests
     End Function
 
     <Fact>
-    Public Sub J11_F9_ShowsTheFileEntriesReadOnly()
+    Public Sub F9_ShowsTheFileEntriesReadOnly()
         Dim frmMain As mFrmMT1280 = FncStart(gstrItem)
         Try
             Dim strShown As String = Nothing
@@ -28,7 +28,7 @@ Public Class DefinitionTests
     End Sub
 
     <Fact>
-    Public Sub J12_ShiftF9_SavesEditsToTheFile_ScreenAndNextReadFollow()
+    Public Sub ShiftF9_SavesEditsToTheFile_ScreenAndNextReadFollow()
         Dim frmMain As mFrmMT1280 = FncStart(gstrItem)
         Try
             SubAnswer(FncDo(Sub(frmDialog)
@@ -47,7 +47,7 @@ Public Class DefinitionTests
     End Sub
 
     <Fact>
-    Public Sub J13_ShiftF5_ReadFolderUsedAtOnce_AndSavedAtClose()
+    Public Sub ShiftF5_ReadFolderUsedAtOnce_AndSavedAtClose()
         Dim frmMain As mFrmMT1280 = FncStart(gstrItem)
         SubAnswer(FncDo(Sub(frmDialog) FncControls(Of TextBox)(frmDialog)(0).Text = gstrWork))
         SubKey(frmMain, 5, True)

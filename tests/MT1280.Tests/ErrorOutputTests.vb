@@ -1,4 +1,4 @@
-'J7 F5 エラー表示、J8 F6 エラー印字、J9 F7 エラーＰＤＦ、J10 F8 エラーＣＳＶ
+'F5 エラー表示、F6 エラー印字、F7 エラーＰＤＦ、F8 エラーＣＳＶ
 Public Class ErrorOutputTests
 
     '3行のうち2行がエラー(部門、店舗)、店舗の項目あり
@@ -16,7 +16,7 @@ Public Class ErrorOutputTests
     End Function
 
     <Fact>
-    Public Sub J10_F8_WritesTitleColumnTitlesAndErrorRows_RemembersFolder()
+    Public Sub F8_WritesTitleColumnTitlesAndErrorRows_RemembersFolder()
         Dim frmMain As mFrmMT1280 = FncTwoErrors()
         Try
             Dim strFile As String = Path.Combine(gstrWork, Guid.NewGuid().ToString("N") & ".csv")
@@ -32,7 +32,7 @@ Public Class ErrorOutputTests
     End Sub
 
     <Fact>
-    Public Sub J9_F7_WritesPdfOfTheErrorRows()
+    Public Sub F7_WritesPdfOfTheErrorRows()
         Dim frmMain As mFrmMT1280 = FncTwoErrors()
         Try
             Dim strFile As String = Path.Combine(gstrWork, Guid.NewGuid().ToString("N") & ".PDF")
@@ -49,7 +49,7 @@ Public Class ErrorOutputTests
     End Sub
 
     <Fact>
-    Public Sub J8_F6_PrintsTheErrorRowsToThePrinter()
+    Public Sub F6_PrintsTheErrorRowsToThePrinter()
         Dim strFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim dtmStart As Date = Now.AddSeconds(-1)
         Dim frmMain As mFrmMT1280 = FncTwoErrors()
@@ -69,7 +69,7 @@ Public Class ErrorOutputTests
     End Sub
 
     <Fact>
-    Public Sub J7_F5_ShowsThePreviewWithItsPages()
+    Public Sub F5_ShowsThePreviewWithItsPages()
         Dim frmMain As mFrmMT1280 = FncStart(ReadTests.gstrItem)
         Try
             SubRead(frmMain, FncCsv(Enumerable.Repeat("4900000000023,A,99,100,0,0", 61).ToArray()))

@@ -1,11 +1,11 @@
-'J4 F11 検索、J5 F10 読込、と読込のチェック
+'F11 検索、F10 読込、と読込のチェック
 Public Class ReadTests
 
     Friend Shared ReadOnly gstrItem() As String = {"商品=商品,1,1,0,1,1,13", "漢字=商品名,1,2,0,0,0,10", "部門=部門,1,3,1,1,0,4",
                                                  "仕入先=仕入先,1,4,1,1,0,6", "税売上=税売上,1,5,0,1,0,1", "最終売上=登録日,1,6,1,1,0,8"}
 
     <Fact>
-    Public Sub J4_F11_ChecksFileAndShowsNameAndRecordCount()
+    Public Sub F11_ChecksFileAndShowsNameAndRecordCount()
         Dim frmMain As mFrmMT1280 = FncStart(gstrItem.Concat({"種別=SYOHIN,1,0,0,0,0,0", "ヘダー=見出し,1,0,0,0,0,0"}).ToArray())
         Try
             Dim strFile As String = FncCsv("SYOHIN", "商品,商品名,部門,仕入先,税,登録日", "4900000000023,A,10,100,0,0",
@@ -20,7 +20,7 @@ Public Class ReadTests
     End Sub
 
     <Fact>
-    Public Sub J5_F10_ReadsRows_CountsOkAndNg_EnablesKeys()
+    Public Sub F10_ReadsRows_CountsOkAndNg_EnablesKeys()
         Dim frmMain As mFrmMT1280 = FncStart(gstrItem)
         Try
             SubRead(frmMain, FncCsv("4900000000023,A,10,100,0,0", "4900000000030,B,99,100,0,0", "4900000000047,C,10,100,0,0",

@@ -1,4 +1,4 @@
-'J2 担当者(Shift+F1、パスワード、起動時の未登録)、J3 対象店舗の選択
+'担当者(Shift+F1、パスワード、起動時の未登録)、対象店舗の選択
 Public Class StaffStoreTests
 
     '担当者マスターの一覧でコードを選んでOK
@@ -11,7 +11,7 @@ Public Class StaffStoreTests
     End Function
 
     <Fact>
-    Public Sub J2_ShiftF1_StaffWithPassword_WrongOneSaysSoAndReopensLookup()
+    Public Sub ShiftF1_StaffWithPassword_WrongOneSaysSoAndReopensLookup()
         Dim frmMain As mFrmMT1280 = FncStart()
         Try
             SubAnswer(FncChoose("2"), FncPassWord("9999"), FncChoose("2"), FncPassWord("1234"))
@@ -25,7 +25,7 @@ Public Class StaffStoreTests
     End Sub
 
     <Fact>
-    Public Sub J2_UnknownStaffAtStart_ShowsUnregisteredAndOpensLookup()
+    Public Sub UnknownStaffAtStart_ShowsUnregisteredAndOpensLookup()
         Dim strTitle As String = ""
         SubAnswer(FncDo(Sub(frmDialog) strTitle = frmDialog.Text, 1))
         Dim frmMain As mFrmMT1280 = FncStart(strStaff:="00099")
@@ -38,7 +38,7 @@ Public Class StaffStoreTests
     End Sub
 
     <Fact>
-    Public Sub J3_StoreSelection_TickedNamesAppearInLabel()
+    Public Sub StoreSelection_TickedNamesAppearInLabel()
         Dim frmMain As mFrmMT1280 = FncStart()
         Try
             SubAnswer(FncStores(0, 2))

@@ -1,8 +1,8 @@
-'J1 起動、J14 F3 中止、J15 F1 終了
+'起動、F3 中止、F1 終了
 Public Class StartTests
 
     <Fact>
-    Public Sub J1_Start_ShowsHeaderAndKeys_WritesDefaultDefinition()
+    Public Sub Start_ShowsHeaderAndKeys_WritesDefaultDefinition()
         Dim frmMain As mFrmMT1280 = FncStart()
         Try
             With frmMain.CntHP
@@ -20,7 +20,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J14_F3_ClearsFileNameAndCounts()
+    Public Sub F3_ClearsFileNameAndCounts()
         Dim frmMain As mFrmMT1280 = FncStart({"商品=商品,1,1,0,1,1,13"})
         Try
             SubAnswer(FncFile(FncCsv("4900000000016", "4900000000023")))
@@ -34,7 +34,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J15_F1_SavesStaffAndLevel_ClosesDatabase()
+    Public Sub F1_SavesStaffAndLevel_ClosesDatabase()
         Dim frmMain As mFrmMT1280 = FncStart()
         SubKey(frmMain, 1)
         Dim strIni As String = File.ReadAllText(Path.Combine(gstrIni, "初期設定.xml"))

@@ -1,4 +1,4 @@
-'J6 F12 実行：商品マスタへの登録・変更と、それに伴うファイル
+'F12 実行：商品マスタへの登録・変更と、それに伴うファイル
 Public Class WriteTests
 
     Private Shared ReadOnly gstrItem() As String = {"店舗=店舗,1,1,1,1,0,5", "商品=商品,1,2,0,1,1,13", "漢字=商品名,1,3,0,0,0,20",
@@ -14,7 +14,7 @@ Public Class WriteTests
     End Function
 
     <Fact>
-    Public Sub J6_F12_InsertsNewUpdatesExisting_WithSendFileAndCounts()
+    Public Sub F12_InsertsNewUpdatesExisting_WithSendFileAndCounts()
         Dim frmMain As mFrmMT1280 = FncWrite(gstrItem, "1,4900000000023,クッキー,10,100,0,300,0,180", "1,4900000000030,ガム,10,100,110,0,0,50",
                                              "1,4900000000016,チョコ改,10,100,0,250,0,150")
         Try
