@@ -9,7 +9,7 @@ Namespace cntFkeyPanel
         Public Event cntFkey_Down(ByVal e As Integer)
         Public Event cntFkey_Mouse(ByVal e As Boolean, ByVal intI As Integer)
 
-        Public mcntFPintF_FUNC(24) As Boolean       'キー有効
+        Public mcntFPblnF_FUNC(24) As Boolean       'キー有効
         Public mcntFPstrL_NAME(24) As String        'キー名
         Public mcntFPstrB_NAME(24) As String        'ボタン名
         Public mcntFPcolBColor(24) As Color
@@ -40,7 +40,7 @@ Namespace cntFkeyPanel
 
         Public Sub mcntFP_Init()
             For intI As Integer = 0 To 24
-                mcntFPintF_FUNC(intI) = False
+                mcntFPblnF_FUNC(intI) = False
                 mcntFPstrL_NAME(intI) = ""
                 mcntFPstrB_NAME(intI) = ""
                 mcntFPcolBColor(intI) = SystemColors.Control
@@ -59,8 +59,8 @@ Namespace cntFkeyPanel
                     For intI As Integer = 1 To 12
                         Dim intKey As Integer = fncKey(intI)
                         mbtnFkey(intI).Text = mcntFPstrL_NAME(intKey) & vbCrLf & mcntFPstrB_NAME(intKey)
-                        mbtnFkey(intI).Enabled = mcntFPintF_FUNC(intKey)
-                        mbtnFkey(intI).BackColor = If(mcntFPintF_FUNC(intKey), mcntFPcolBColor(intKey), SystemColors.Control)
+                        mbtnFkey(intI).Enabled = mcntFPblnF_FUNC(intKey)
+                        mbtnFkey(intI).BackColor = If(mcntFPblnF_FUNC(intKey), mcntFPcolBColor(intKey), SystemColors.Control)
                         mbtnFkey(intI).ForeColor = mcntFPcolFColor(intKey)
                     Next
                 Case 5
@@ -78,7 +78,7 @@ Namespace cntFkeyPanel
         'キー番号(1～12)を表示中のページのキーにして、有効ならcntFkey_Downを起こす
         Public Sub cntFkey_Down_Chk(ByVal intI As Integer)
             Dim intKey As Integer = If(intI <= 12, fncKey(intI), intI)
-            If intKey <= 24 AndAlso mcntFPintF_FUNC(intKey) Then
+            If intKey <= 24 AndAlso mcntFPblnF_FUNC(intKey) Then
                 RaiseEvent cntFkey_Down(intKey)
             End If
         End Sub

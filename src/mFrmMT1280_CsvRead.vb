@@ -127,7 +127,7 @@ Dim intLine As Integer
 
             FncCSV_File_Check = False
         Else
-            gstrCSV_File_Co = intLine
+            gintCSV_File_Co = intLine
         End If
 
 
@@ -178,7 +178,7 @@ Do Until objStreamReader.Peek() = -1 'ストリームの最後まで繰り返す
 
     intLine = intLine + 1    '行数
 
-    ' Line skipping must match FncCSV_File_Check, so that intRec ends at gstrCSV_File_Co.
+    ' Line skipping must match FncCSV_File_Check, so that intRec ends at gintCSV_File_Co.
     If intLine = 1 Then
         If gint1LineFlag > 0 Or gint2LineFlag > 0 Then
         Else

@@ -109,7 +109,7 @@ Partial Public Class mFrmMT1280
                 End If
 
                 Me.txtCSV_File.Text = gstrCSV_File_Name
-                Me.lblRead_Co.Text = Format(gstrCSV_File_Co, "#,##0")
+                Me.lblRead_Co.Text = Format(gintCSV_File_Co, "#,##0")
 
                 ' After a search, only end (1), initialize (3) and read (10) stay enabled, and
                 ' focus moves to the read key.

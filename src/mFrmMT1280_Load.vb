@@ -102,7 +102,7 @@ Partial Public Class mFrmMT1280
         gintIni端末 = CInt(gobjCommDB.Xml初期設定.Xml端末)          '端末
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称            '端末
         glngIni担当者 = CLng(gobjCommDB.Xml初期設定.Xml担当者)          '担当者
-        gintInt複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)
+        gintIni複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
 
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
@@ -201,62 +201,62 @@ Partial Public Class mFrmMT1280
         Me.CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")
         Me.CntHP.mcntHP_Disp()
 
-        Me.CntFP.mcntFPintF_FUNC(0) = True
-        Me.CntFP.mcntFPintF_FUNC(1) = True
+        Me.CntFP.mcntFPblnF_FUNC(0) = True
+        Me.CntFP.mcntFPblnF_FUNC(1) = True
         Me.CntFP.mcntFPstrL_NAME(1) = "F1"
         Me.CntFP.mcntFPstrB_NAME(1) = "終了"
         Me.CntFP.mcntFPcolBColor(1) = Color.LightCoral
         Me.CntFP.mcntFPcolFColor(1) = Color.Black
 
-        Me.CntFP.mcntFPintF_FUNC(3) = True
+        Me.CntFP.mcntFPblnF_FUNC(3) = True
         Me.CntFP.mcntFPstrL_NAME(3) = "F3"
         Me.CntFP.mcntFPstrB_NAME(3) = "中止"
         Me.CntFP.mcntFPcolBColor(3) = Color.LightPink
         Me.CntFP.mcntFPcolFColor(3) = Color.Red
 
-        Me.CntFP.mcntFPintF_FUNC(5) = True
+        Me.CntFP.mcntFPblnF_FUNC(5) = True
         Me.CntFP.mcntFPstrL_NAME(5) = "F5"
         Me.CntFP.mcntFPstrB_NAME(5) = "ｴﾗｰ表示"
         Me.CntFP.mcntFPcolBColor(5) = gcolBフリー
         Me.CntFP.mcntFPcolFColor(5) = gcolFフリー
 
-        Me.CntFP.mcntFPintF_FUNC(6) = True
+        Me.CntFP.mcntFPblnF_FUNC(6) = True
         Me.CntFP.mcntFPstrL_NAME(6) = "F6"
         Me.CntFP.mcntFPstrB_NAME(6) = "ｴﾗｰ印字"
         Me.CntFP.mcntFPcolBColor(6) = gcolB新規
         Me.CntFP.mcntFPcolFColor(6) = gcolF新規
 
-        Me.CntFP.mcntFPintF_FUNC(7) = True
+        Me.CntFP.mcntFPblnF_FUNC(7) = True
         Me.CntFP.mcntFPstrL_NAME(7) = "F7"
         Me.CntFP.mcntFPstrB_NAME(7) = "ｴﾗｰＰＤＦ"
         Me.CntFP.mcntFPcolBColor(7) = gcolB変更
         Me.CntFP.mcntFPcolFColor(7) = gcolF変更
 
-        Me.CntFP.mcntFPintF_FUNC(8) = True
+        Me.CntFP.mcntFPblnF_FUNC(8) = True
         Me.CntFP.mcntFPstrL_NAME(8) = "F8"
         Me.CntFP.mcntFPstrB_NAME(8) = "ｴﾗｰＣＳＶ"
         Me.CntFP.mcntFPcolBColor(8) = gcolB削除
         Me.CntFP.mcntFPcolFColor(8) = gcolF削除
 
-        Me.CntFP.mcntFPintF_FUNC(9) = True
+        Me.CntFP.mcntFPblnF_FUNC(9) = True
         Me.CntFP.mcntFPstrL_NAME(9) = "F9"
         Me.CntFP.mcntFPstrB_NAME(9) = "定義確認"
         Me.CntFP.mcntFPcolBColor(9) = gcolB印字
         Me.CntFP.mcntFPcolFColor(9) = gcolF印字
 
-        Me.CntFP.mcntFPintF_FUNC(10) = True
+        Me.CntFP.mcntFPblnF_FUNC(10) = True
         Me.CntFP.mcntFPstrL_NAME(10) = "F10"
         Me.CntFP.mcntFPstrB_NAME(10) = "読込"
         Me.CntFP.mcntFPcolBColor(10) = Color.LightGray
         Me.CntFP.mcntFPcolFColor(10) = Color.Black
 
-        Me.CntFP.mcntFPintF_FUNC(11) = True
+        Me.CntFP.mcntFPblnF_FUNC(11) = True
         Me.CntFP.mcntFPstrL_NAME(11) = "F11"
         Me.CntFP.mcntFPstrB_NAME(11) = "検索"
         Me.CntFP.mcntFPcolBColor(11) = Color.LightGray
         Me.CntFP.mcntFPcolFColor(11) = Color.Black
 
-        Me.CntFP.mcntFPintF_FUNC(12) = True
+        Me.CntFP.mcntFPblnF_FUNC(12) = True
         Me.CntFP.mcntFPstrL_NAME(12) = "F12"
         Me.CntFP.mcntFPstrB_NAME(12) = "実行"
         Me.CntFP.mcntFPcolBColor(12) = Color.WhiteSmoke
@@ -265,19 +265,19 @@ Partial Public Class mFrmMT1280
         ' Entries 13 to 24 are the Shift layer, where the index is the key number plus 12. For
         ' example, Shift+F1 is 13 and Shift+F9 is 21. The trailing space sets these labels apart
         ' from the plain keys.
-        Me.CntFP.mcntFPintF_FUNC(13) = True
+        Me.CntFP.mcntFPblnF_FUNC(13) = True
         Me.CntFP.mcntFPstrL_NAME(13) = "F1 "
         Me.CntFP.mcntFPstrB_NAME(13) = "担当者"
         Me.CntFP.mcntFPcolBColor(13) = Color.LightGray
         Me.CntFP.mcntFPcolFColor(13) = Color.Black
 
-        Me.CntFP.mcntFPintF_FUNC(21) = True
+        Me.CntFP.mcntFPblnF_FUNC(21) = True
         Me.CntFP.mcntFPstrL_NAME(21) = "F9 "
         Me.CntFP.mcntFPstrB_NAME(21) = "定義変更"
         Me.CntFP.mcntFPcolBColor(21) = Color.LightPink
         Me.CntFP.mcntFPcolFColor(21) = Color.Red
 
-        Me.CntFP.mcntFPintF_FUNC(17) = True
+        Me.CntFP.mcntFPblnF_FUNC(17) = True
         Me.CntFP.mcntFPstrL_NAME(17) = "F5 "
         Me.CntFP.mcntFPstrB_NAME(17) = "設定"
         Me.CntFP.mcntFPcolBColor(17) = Color.LightGray
@@ -288,7 +288,7 @@ Partial Public Class mFrmMT1280
         For intI = 1 To 24
             ' Flags 1 to 24 are saved here so that subFkey_Function can restore this layout later.
             ' Entry 0 is not saved.
-            Fkey(intI) = Me.CntFP.mcntFPintF_FUNC(intI)
+            Fkey(intI) = Me.CntFP.mcntFPblnF_FUNC(intI)
         Next
 
         ' ファンクション情報の表示
@@ -321,7 +321,7 @@ Partial Public Class mFrmMT1280
 
         ' Puts back the function-key flags saved when the form was shown.
         For intI = 1 To 24
-            Me.CntFP.mcntFPintF_FUNC(intI) = Fkey(intI)
+            Me.CntFP.mcntFPblnF_FUNC(intI) = Fkey(intI)
         Next
 
         ' ファンクション情報の表示

@@ -159,7 +159,7 @@ Module mdlMT1280
     Public gintIni端末 As Integer
     Public gstrIni端末名称 As String
     Public glngIni担当者 As Long
-    Public gintInt複数起動 As Integer
+    Public gintIni複数起動 As Integer
     Public gstrIniオラクル As String
     Public gstrIniCSV_READ_PATH As String
     Public gstrIniCSV_READ_PATHLast As String
@@ -204,7 +204,7 @@ Module mdlMT1280
 #Region "処理データ"
     Public gudtSYOHN() As udtSYOHN
     Public gstrCSV_File_Name As String
-    Public gstrCSV_File_Co As Integer
+    Public gintCSV_File_Co As Integer
     Public gintOK_Co As Integer
     Public gintNG_Co As Integer
     Public gintWrite_Co As Integer

@@ -13,7 +13,7 @@ Public Class ReadTests
             SubAnswer(FncFile(strFile))
             SubKey(frmMain, 11)
             Assert.Equal({strFile, "5"}, {frmMain.txtCSV_File.Text, frmMain.lblRead_Co.Text})
-            Assert.True(frmMain.CntFP.mcntFPintF_FUNC(10))
+            Assert.True(frmMain.CntFP.mcntFPblnF_FUNC(10))
         Finally
             SubClose(frmMain)
         End Try
@@ -27,8 +27,8 @@ Public Class ReadTests
                                     "4900000000055,D,10,100,0,0", "4900000000061,E,10,100,0,0"))
             Assert.Equal({"3", "2"}, {frmMain.lblOK_Co.Text, frmMain.lblNG_Co.Text})
             With frmMain.CntFP
-                Assert.Equal({True, True, True, True, True, False, False}, {.mcntFPintF_FUNC(5), .mcntFPintF_FUNC(6), .mcntFPintF_FUNC(7),
-                             .mcntFPintF_FUNC(8), .mcntFPintF_FUNC(12), .mcntFPintF_FUNC(10), .mcntFPintF_FUNC(11)})
+                Assert.Equal({True, True, True, True, True, False, False}, {.mcntFPblnF_FUNC(5), .mcntFPblnF_FUNC(6), .mcntFPblnF_FUNC(7),
+                             .mcntFPblnF_FUNC(8), .mcntFPblnF_FUNC(12), .mcntFPblnF_FUNC(10), .mcntFPblnF_FUNC(11)})
             End With
         Finally
             SubClose(frmMain)

@@ -10,7 +10,7 @@ Public Class StartTests
             End With
             With frmMain.CntFP
                 Assert.Equal({"終了", "検索", "担当者", "定義変更"}, {.mcntFPstrB_NAME(1), .mcntFPstrB_NAME(11), .mcntFPstrB_NAME(13), .mcntFPstrB_NAME(21)})
-                Assert.Equal({True, True, True, False, False}, {.mcntFPintF_FUNC(1), .mcntFPintF_FUNC(11), .mcntFPintF_FUNC(13), .mcntFPintF_FUNC(10), .mcntFPintF_FUNC(12)})
+                Assert.Equal({True, True, True, False, False}, {.mcntFPblnF_FUNC(1), .mcntFPblnF_FUNC(11), .mcntFPblnF_FUNC(13), .mcntFPblnF_FUNC(10), .mcntFPblnF_FUNC(12)})
             End With
             Assert.True(File.Exists(gstrDefinitionFile))
             Assert.Equal("商品ＣＳＶ取込  処理", frmMain.lblTiTle.Text)
